@@ -30,6 +30,7 @@ Public Class NetworkCheck
         Try
             ' updateStatus and runScan both read this object.
             mycomputer = New Microsoft.VisualBasic.Devices.Computer()
+            AddHandler mycomputer.Network.NetworkAvailabilityChanged, AddressOf MyComputerNetwork_NetworkAvailabilityChanged
         Catch ex As Exception
 
         End Try
