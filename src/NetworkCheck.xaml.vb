@@ -803,6 +803,7 @@ Public Class NetworkCheck
         Else
             ' with the response get the status code (200 is ok)
             If response.StatusCode = HttpStatusCode.OK Then
+                response.Close()
                 Return testUrlStatus.Success
             End If
 
