@@ -20,8 +20,8 @@ Public Class NetworkCheck
         InitializeComponent()
 
         Try
-            ' Creation can fail where the WLAN API is unavailable. wifi then stays Nothing, and
-            ' ScanWirelessForNetworks returns at once.
+            ' Creation can fail where the WLAN API is unavailable. wifi then stays Nothing,
+            ' updateStatus reads no Wi-Fi details and ScanWirelessForNetworks returns at once.
             wifi = New WlanClient()
         Catch ex As Exception
             ' probably not running windows XP SP2
@@ -301,7 +301,7 @@ Public Class NetworkCheck
         ' These are reset on every run so that a wired or failed result shows no signal. A
         ' strength of 0 is what the image logic treats as no wireless reading.
         _security = ""
-        If isWireless = True Then
+        If isWireless = True AndAlso wifi IsNot Nothing Then
 
             ' get wireless network info
             Dim connInfo As Wlan.WlanConnectionAttributes = getCurrentWirelessConnection()
@@ -432,13 +432,13 @@ Public Class NetworkCheck
                 Dim myResponse As HttpWebResponse = CType(myRequest.GetResponse(), HttpWebResponse)
                 Dim sr As StreamReader = New StreamReader(myResponse.GetResponseStream())
                 _wanIP = sr.ReadToEnd()
+                myResponse.Close()
+                sr.Close()
                 ' The +8 skips the six characters of "<BODY>" and the CRLF that must follow it,
                 ' and the address is then read up to the next CRLF. For a body tag at index 40,
                 ' reading starts at index 48.
                 Dim pos As Integer = (_wanIP.IndexOf("<BODY>")) + 8
                 _wanIP = _wanIP.Substring(pos, _wanIP.IndexOf(vbCrLf, pos) - pos)
-                myResponse.Close()
-                sr.Close()
                 ' Parse serves only as a check. Any text that is not an IP address throws, and the
                 ' Catch below resets _wanIP to "", so callers see either a parsable address or "".
                 System.Net.IPAddress.Parse(_wanIP)
@@ -811,6 +811,8 @@ Public Class NetworkCheck
             response.Close()
         End If
 
+        ' any other status, such as 204, is a failure
+        Return testUrlStatus.Failure
     End Function
 
     ' Renews DHCP lease
