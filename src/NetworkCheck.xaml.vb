@@ -508,11 +508,10 @@ Public Class NetworkCheck
     End Sub
 
     ' get MAC address from router
-    Private Function getMacAddress(ByVal remoteIP As String) As Object
+    Private Function getMacAddress(ByVal remoteIP As String) As String
 
         ' Declare Variables.
-        Dim intErray As Integer
-        Dim strPing As String
+        Dim macAddressString As String
 
         Try
             Dim remoteIPAddress As System.Net.IPAddress
@@ -532,19 +531,19 @@ Public Class NetworkCheck
             Dim macAddrLen As Integer = pMacAddr.Length
             ' The return code is not checked. The six-byte buffer starts zeroed, so a lookup that
             ' fills nothing yields "00:00:00:00:00:00", which updateStatus maps to "".
-            intErray = SendARP(System.BitConverter.ToInt32(remoteIPAddress.GetAddressBytes, 0), 0, pMacAddr, macAddrLen)
+            SendARP(destIPInt, 0, pMacAddr, macAddrLen)
 
             ' Convert In MAC address into a string.
-            strPing = ""
+            macAddressString = ""
 
             For Each b As Byte In pMacAddr
-                If strPing <> "" Then
-                    strPing &= ":"
+                If macAddressString <> "" Then
+                    macAddressString &= ":"
                 End If
-                strPing &= b.ToString("X2")
+                macAddressString &= b.ToString("X2")
             Next
 
-            Return strPing
+            Return macAddressString
         Catch ex As Exception
 
         End Try
