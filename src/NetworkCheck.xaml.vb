@@ -179,7 +179,7 @@ Public Class NetworkCheck
         _computerName = mycomputer.Name
 
         ' get ipaddress
-        _IPAddress = getIPAddress(Dns.GetHostName)
+        _IPAddress = getIPAddress(hostName)
 
         ' get gateway IP, connection type, gateway IP from network interface
         Dim eth As NetworkInterface = Nothing
@@ -315,9 +315,8 @@ Public Class NetworkCheck
 
             ' get signal strength
             Try
-                ' The quality goes through a string and is converted back to Integer implicitly.
                 ' If reading fails, it stays 0.
-                _signalStrength = connInfo.wlanAssociationAttributes.wlanSignalQuality.ToString
+                _signalStrength = connInfo.wlanAssociationAttributes.wlanSignalQuality
             Catch ex As Exception
 
             End Try
