@@ -182,8 +182,8 @@ Public Class NetworkCheck
         _IPAddress = getIPAddress(hostName)
 
         ' get gateway IP, connection type, gateway IP from network interface
-        Dim eth As NetworkInterface = Nothing
-        Dim wireless As NetworkInterface = Nothing
+        Dim gatewayInterface As NetworkInterface = Nothing
+        Dim upInterface As NetworkInterface = Nothing
         Dim networkInterfaceDescription As String = ""
         _gatewayIPAddress = ""
 
@@ -193,7 +193,7 @@ Public Class NetworkCheck
             networkInterfaceDescription &= netif.Description & " (" & netif.NetworkInterfaceType.ToString & ")" & vbCrLf
             If netif.NetworkInterfaceType <> NetworkInterfaceType.Loopback AndAlso netif.NetworkInterfaceType <> NetworkInterfaceType.Tunnel Then
                 If netif.OperationalStatus = OperationalStatus.Up Then
-                    wireless = netif
+                    upInterface = netif
                     Try
                         Dim gwIpAddresses As GatewayIPAddressInformationCollection = netif.GetIPProperties.GatewayAddresses
                         If gwIpAddresses.Count > 0 Then
@@ -207,7 +207,7 @@ Public Class NetworkCheck
                     ' we will go on to the next loop  (The term loop doesn't normally apply to foreach loops.  In this instance we are
                     ' are possibly going through more than one iteration of the next statement.)
                     If _gatewayIPAddress <> "" And _gatewayIPAddress <> "0.0.0.0" Then
-                        eth = netif
+                        gatewayInterface = netif
                         Exit For
                     End If
                 End If
@@ -216,16 +216,16 @@ Public Class NetworkCheck
 
         Dim isWireless As Boolean = False
 
-        ' if eth is nothing then we don't have a connected network
-        If eth Is Nothing Then
-            If wireless Is Nothing Then
+        ' if gatewayInterface is nothing then we don't have a connected network
+        If gatewayInterface Is Nothing Then
+            If upInterface Is Nothing Then
                 _networkType = connectionType.Disconnected
                 _adapter = ""
             Else
-                _adapter = wireless.Description
+                _adapter = upInterface.Description
                 ' The type rests only on the connection name containing "wireless" in any letter
                 ' case. Any other name counts as Wired, and then no Wi-Fi details are read below.
-                If wireless.Name.ToLower.Contains("wireless") Then
+                If upInterface.Name.ToLower.Contains("wireless") Then
                     _networkType = connectionType.Wireless
                     isWireless = True
                 Else
@@ -235,9 +235,9 @@ Public Class NetworkCheck
 
             ' we have a network connection
         Else
-            _adapter = eth.Description
+            _adapter = gatewayInterface.Description
 
-            If eth.Name.ToLower.Contains("wireless") Then
+            If gatewayInterface.Name.ToLower.Contains("wireless") Then
                 _networkType = connectionType.Wireless
                 isWireless = True
             Else
@@ -250,13 +250,13 @@ Public Class NetworkCheck
         ' get MAC address
         Dim macAddressString As String = ""
         Try
-            If eth Is Nothing Then
-                If wireless Is Nothing Then
+            If gatewayInterface Is Nothing Then
+                If upInterface Is Nothing Then
                     macAddressString = ""
                 Else
                     ' The bytes become two-digit uppercase hex joined by colons, as in
                     ' 00:1A:2B:3C:4D:5E. An adapter with no physical address gives "".
-                    For Each b As Byte In wireless.GetPhysicalAddress.GetAddressBytes()
+                    For Each b As Byte In upInterface.GetPhysicalAddress.GetAddressBytes()
                         If macAddressString <> "" Then
                             macAddressString &= ":"
                         End If
@@ -264,7 +264,7 @@ Public Class NetworkCheck
                     Next
                 End If
             Else
-                For Each b As Byte In eth.GetPhysicalAddress.GetAddressBytes()
+                For Each b As Byte In gatewayInterface.GetPhysicalAddress.GetAddressBytes()
                     If macAddressString <> "" Then
                         macAddressString &= ":"
                     End If
