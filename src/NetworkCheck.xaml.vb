@@ -485,7 +485,7 @@ Public Class NetworkCheck
 
     ' return true if internet is connected
     Private Function isInternetConnected() As Boolean
-        Dim dwConnectedStat As Long
+        Dim dwConnectedStat As Integer
         ' Only the Boolean result is used; the connection flags written to dwConnectedStat are
         ' discarded.
         Return InternetGetConnectedState(dwConnectedStat, 0)
