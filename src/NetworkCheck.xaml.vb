@@ -800,13 +800,14 @@ Public Class NetworkCheck
             Return testUrlStatus.Failure
         Else
             ' with the response get the status code (200 is ok)
-            If response.StatusCode = HttpStatusCode.OK Then
-                response.Close()
-                Return testUrlStatus.Success
-            End If
+            Dim statusCode As HttpStatusCode = response.StatusCode
 
             ' close the response
             response.Close()
+
+            If statusCode = HttpStatusCode.OK Then
+                Return testUrlStatus.Success
+            End If
         End If
 
         ' any other status, such as 204, is a failure
